@@ -4,8 +4,8 @@
 # script.
 set -euo pipefail
 cd "$(dirname "$0")"
-dotnet build stubs/SqlServer/SqlServer.vbproj -nologo -v q
-dotnet build src/DALDATRA.vbproj -nologo -v q
+dotnet build stubs/SqlServer/SqlServer.vbproj -nologo -v q -clp:ErrorsOnly
+dotnet build src/DALDATRA.vbproj -nologo -v q -clp:ErrorsOnly
 scripts=(src/CS_GL_CODEMAKER3.sql)
 for script in "$@"; do scripts+=("$(realpath "$script")"); done
 dotnet stubs/SqlServer/bin/Debug/net10.0/SqlServer.dll 14330 "${scripts[@]}" &

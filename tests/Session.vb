@@ -36,6 +36,22 @@ Public Class Session
         If failure IsNot Nothing Then Throw New Exception(failure.ToString)
     End Sub
 
+    ''' <summary>
+    ''' Starts the program's main window, the default instance of Form1, loads the workbook through Load
+    ''' Excel File where one is given, and sets the period.
+    ''' </summary>
+    Public Function Start(Optional ByVal book As String = Nothing, Optional ByVal year As Integer = 2030, Optional ByVal month As Integer = 2) As Form1
+        Dim main = Global.DALDATRA.My.MyProject.Forms.Form1
+        main.Show()
+        If book IsNot Nothing Then
+            FileToOpen = book
+            main.BtnLoad.PerformClick()
+        End If
+        main.NudYear.Value = year
+        main.NudMonth.Value = month
+        Return main
+    End Function
+
     Private Sub Answer()
         For Each open As Form In Application.OpenForms.Cast(Of Form).ToList
             Dim kind = open.GetType.Name
@@ -83,6 +99,29 @@ Public Class Session
             connection.Open()
             command.ExecuteNonQuery()
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' Puts a small ledger of the year into the tables: a chart of levels 2 to 4 with journal items of
+    ''' branches 0 and 1 in months 1 to 3, and revenue, cost, inventory and scrap rows of branches CSM and CSM1.
+    ''' </summary>
+    Public Shared Sub PutLedger(ByVal year As Integer)
+        For Each a In {New Object() {"11", "CURRENT ASSETS", 2, ""}, New Object() {"111", "CASH", 3, ""}, New Object() {"1111", "CASH ON HAND", 4, "100001"},
+                       New Object() {"1112", "BANK", 4, "100002"}, New Object() {"41", "SALES", 2, ""}, New Object() {"4111", "SALES LOCAL", 4, "400001"}, New Object() {"6111", "OTHER INCOME", 4, ""}}
+            Sql("INSERT INTO GL_CHART (ACC_YEAR, ACC_NO, ACC_NAME_ENG, ACC_NAME_THA, ACC_LEVEL, ACC_TYPE, ASC_NO, OLD_NO) VALUES (@p0, @p1, @p2, @p2, @p3, '0', '0001', @p4)", year, a(0), a(1), a(2), a(3))
+        Next
+        For Each i In {New Object() {1, "0", "1111", 1, 100}, New Object() {2, "1", "1112", 1, 50}, New Object() {2, "1", "4111", 2, 150}, New Object() {3, "0", "1111", 2, 30}}
+            Sql("INSERT INTO GL_JOURNAL_ITEM (BOOK_YEAR, BOOK_MONTH, BRANCH_CODE, ACC_NO, DEBIT_CREDIT, AMOUNT) VALUES (@p0, @p1, @p2, @p3, @p4, @p5)", year, i(0), i(1), i(2), i(3), i(4))
+        Next
+        For Each r In {New Object() {1, "CSM", "300000", "SALES", 10, 1000}, New Object() {2, "CSM", "300000", "SALES", 5, 600}, New Object() {2, "CSM1", "310000", "SCRAP SALES", 2, 80}}
+            Sql("INSERT INTO GL_REVENUE (YEAR, MONTH, BRANCH, GR, AC_CODE, DESCRIPTION, WT, AMT) VALUES (@p0, @p1, @p2, 'R1', @p3, @p4, @p5, @p6)", year, r(0), r(1), r(2), r(3), r(4), r(5))
+            Sql("INSERT INTO GL_CGS (YEAR, MONTH, BRANCH, GR, SGR, ACC_NO, DESCRIPTION, WT, AMT) VALUES (@p0, @p1, @p2, 'C1', 'S1', @p3, @p4, @p5, @p6)", year, r(0), r(1), r(2), r(3), r(4), r(5))
+        Next
+        Sql("INSERT INTO GL_INVENTORY (YEAR, MONTH, MAT_TYPE, MAT_ABV, IN_WT, OUT_WT, BAL_WT, AMOUNT) VALUES (@p0, 2, 'COIL & SHEETS', 'CR', 100, 40, 60, 1500)", year)
+        Sql("INSERT INTO GL_INVENTORY (YEAR, MONTH, MAT_TYPE, MAT_ABV, IN_WT, OUT_WT, BAL_WT, AMOUNT) VALUES (@p0, 2, 'COIL & SHEETS', 'CR', 0, 0, 20, 500)", year)
+        Sql("INSERT INTO GL_INVENTORY (YEAR, MONTH, MAT_TYPE, MAT_ABV, IN_WT, OUT_WT, BAL_WT, AMOUNT) VALUES (@p0, 2, 'CUT STEELS', 'GI', 10, 0, 10, 0)", year)
+        Sql("INSERT INTO GL_SCRAP (YEAR, MONTH, BRANCH, IN_WT, OUT_WT) VALUES (@p0, 2, 'CSM1', 12.5, 4)", year)
+        Sql("INSERT INTO GL_SCRAP (YEAR, MONTH, BRANCH, IN_WT, OUT_WT) VALUES (@p0, 2, 'CSM1', 0, 1)", year)
     End Sub
 
     ''' <summary>
