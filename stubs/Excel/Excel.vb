@@ -196,12 +196,8 @@ Public Class Range
     End Property
 
     Public Sub ClearContents()
-        For r = Area.FirstRow To Math.Min(Area.LastRow, Sheet.LastRowNum)
-            Dim line = Sheet.GetRow(r)
-            If line Is Nothing Then Continue For
-            For Each cell In line.Cells
-                If cell.ColumnIndex >= Area.FirstColumn AndAlso cell.ColumnIndex <= Area.LastColumn Then cell.SetBlank()
-            Next
+        For Each cell In Existing()
+            cell.SetBlank()
         Next
     End Sub
 
@@ -210,17 +206,8 @@ Public Class Range
     ''' </summary>
     Public Function Find(ByVal What As Object, Optional ByVal After As Object = Nothing, Optional ByVal LookIn As Object = Nothing, Optional ByVal LookAt As Object = Nothing, Optional ByVal SearchOrder As Object = Nothing, Optional ByVal SearchDirection As XlSearchDirection = XlSearchDirection.xlNext, Optional ByVal MatchCase As Object = Nothing, Optional ByVal MatchByte As Object = Nothing, Optional ByVal SearchFormat As Object = Nothing) As Range
         Dim formatter As New DataFormatter
-        For r = Area.FirstRow To Math.Min(Area.LastRow, Sheet.LastRowNum)
-            Dim line = Sheet.GetRow(r)
-            If line Is Nothing Then Continue For
-            For Each cell In line.Cells
-                If cell.ColumnIndex >= Area.FirstColumn AndAlso cell.ColumnIndex <= Area.LastColumn AndAlso
-                   formatter.FormatCellValue(cell).IndexOf(CStr(What), StringComparison.OrdinalIgnoreCase) >= 0 Then
-                    Return New Range(Sheet, New CellRangeAddress(r, r, cell.ColumnIndex, cell.ColumnIndex))
-                End If
-            Next
-        Next
-        Return Nothing
+        Dim found = Existing().FirstOrDefault(Function(cell) formatter.FormatCellValue(cell).IndexOf(CStr(What), StringComparison.OrdinalIgnoreCase) >= 0)
+        Return If(found Is Nothing, Nothing, New Range(Sheet, New CellRangeAddress(found.RowIndex, found.RowIndex, found.ColumnIndex, found.ColumnIndex)))
     End Function
 
     ''' <summary>
@@ -240,6 +227,19 @@ Public Class Range
             records.MoveNext()
         Loop
         Return count
+    End Function
+
+    ''' <summary>
+    ''' The cells of the range that the sheet holds, row by row.
+    ''' </summary>
+    Private Iterator Function Existing() As IEnumerable(Of ICell)
+        For r = Area.FirstRow To Math.Min(Area.LastRow, Sheet.LastRowNum)
+            Dim line = Sheet.GetRow(r)
+            If line Is Nothing Then Continue For
+            For Each cell In line.Cells
+                If cell.ColumnIndex >= Area.FirstColumn AndAlso cell.ColumnIndex <= Area.LastColumn Then Yield cell
+            Next
+        Next
     End Function
 
     Private Function CellAt(ByVal r As Integer, ByVal c As Integer) As ICell
