@@ -121,7 +121,7 @@ Module SqlServer
     ' An RPC names sp_executesql by its number (its first two parameters are the statement and the
     ' declarations) or a procedure of the script by its name.
     Private Function Rpc(message As Byte()) As Byte()
-        Dim sql As String
+        Dim sql As String = Nothing
         Dim parameters As New List(Of KeyValuePair(Of String, Object))
         Try
             Dim pos = BitConverter.ToInt32(message, 0)
@@ -227,7 +227,8 @@ Module SqlServer
         End While
         Dim types(reader.FieldCount - 1) As Byte
         For c = 0 To reader.FieldCount - 1
-            Dim present = rows.Select(Function(row) row(c)).Where(Function(value) Not IsDBNull(value)).ToList()
+            Dim column = c
+            Dim present = rows.Select(Function(row) row(column)).Where(Function(value) Not IsDBNull(value)).ToList()
             types(c) = If(present.Count = 0 OrElse present.Any(Function(value) TypeOf value Is String OrElse TypeOf value Is Byte()), &HE7,
                           If(present.All(Function(value) TypeOf value Is Long), &H26, &H6D))
         Next
