@@ -246,6 +246,8 @@ Partial Public Class Form1
             Next
         Next
 
+        ' CopyFromRecordset starts at the current record, which AddNew left on the last one.
+        If Not result.EOF Then result.MoveFirst()
         Return result
     End Function
 End Class

@@ -31,6 +31,8 @@ Public Class Form2
                 result_Fields(i).Value = inRow(i)
             Next
         Next
+        ' CopyFromRecordset starts at the current record, which AddNew left on the last one.
+        If Not result.EOF Then result.MoveFirst()
         Return result
     End Function
 

@@ -211,12 +211,12 @@ Public Class Range
     End Function
 
     ''' <summary>
-    ''' Writes every record from the range's top-left cell down, one row a record, and returns their count.
+    ''' Writes the records from the current one to the end, from the range's top-left cell down, one row a
+    ''' record, and returns their count.
     ''' </summary>
     Public Function CopyFromRecordset(ByVal Data As Object, Optional ByVal MaxRows As Object = Nothing, Optional ByVal MaxColumns As Object = Nothing) As Integer
         Dim records As ADODB.Recordset = Data
         Dim count As Integer
-        records.MoveFirst()
         Do Until records.EOF
             For c = 0 To records.Fields.Count - 1
                 Dim item = records.Fields(c).Value
