@@ -75,7 +75,7 @@ Partial Public Class Form1
         wst1.Range("A" & 3, "G" & Last_Row).ClearContents()
         ' The leading apostrophe makes Excel store the heading as text. D1 is overwritten on every
         ' run, not cleared.
-        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear & "'"
+        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear
         While dr.Read = True
             If dr.Item("acc_no").ToString.StartsWith("6") Then
             Else
@@ -111,7 +111,7 @@ Partial Public Class Form1
         Last_Row = wst1.Cells.Find(CStr(Chr(26)), Type.Missing, Type.Missing, Type.Missing, Type.Missing, Excel.XlSearchDirection.xlNext, Type.Missing, Type.Missing, Type.Missing).Row
 
         wst1.Range("A" & 3, "G" & Last_Row).ClearContents()
-        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear & "'"
+        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear
         While dr.Read = True
             If dr.Item("acc_no").ToString.StartsWith("6") Then
             Else
@@ -139,7 +139,7 @@ Partial Public Class Form1
         Last_Row = wst1.Cells.Find(CStr(Chr(26)), Type.Missing, Type.Missing, Type.Missing, Type.Missing, Excel.XlSearchDirection.xlNext, Type.Missing, Type.Missing, Type.Missing).Row
 
         wst1.Range("A" & 3, "G" & Last_Row).ClearContents()
-        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear & "'"
+        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear
         While dr.Read = True
             If dr.Item("acc_no").ToString.StartsWith("6") Then
             Else
@@ -167,7 +167,7 @@ Partial Public Class Form1
         Last_Row = wst1.Cells.Find(CStr(Chr(26)), Type.Missing, Type.Missing, Type.Missing, Type.Missing, Excel.XlSearchDirection.xlNext, Type.Missing, Type.Missing, Type.Missing).Row
 
         wst1.Range("A" & 3, "G" & Last_Row).ClearContents()
-        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear & "'"
+        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear
         While dr.Read = True
             If dr.Item("acc_no").ToString.StartsWith("6") Then
             Else
@@ -195,7 +195,7 @@ Partial Public Class Form1
         Last_Row = wst1.Cells.Find(CStr(Chr(26)), Type.Missing, Type.Missing, Type.Missing, Type.Missing, Excel.XlSearchDirection.xlNext, Type.Missing, Type.Missing, Type.Missing).Row
 
         wst1.Range("A" & 3, "G" & Last_Row).ClearContents()
-        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear & "'"
+        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear
         While dr.Read = True
             If dr.Item("acc_no").ToString.StartsWith("6") Then
             Else
@@ -223,7 +223,7 @@ Partial Public Class Form1
         Last_Row = wst1.Cells.Find(CStr(Chr(26)), Type.Missing, Type.Missing, Type.Missing, Type.Missing, Excel.XlSearchDirection.xlNext, Type.Missing, Type.Missing, Type.Missing).Row
 
         wst1.Range("A" & 3, "G" & Last_Row).ClearContents()
-        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear & "'"
+        wst1.Range("D1").Value = "'                   AS ENDING OF " & MonthArray(Val(BMonth) - 1) & ", " & BYear
         While dr.Read = True
             If dr.Item("acc_no").ToString.StartsWith("6") Then
             Else

@@ -55,7 +55,7 @@ Partial Public Class Form1
 
         ' Month names are indexed from zero, so month 1 gives "JANUARY". A month outside 1 to 12
         ' raises an index error. The leading apostrophe makes Excel store the heading as text.
-        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year & "'"
+        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year
 
         Do While sdr.Read
 
@@ -100,7 +100,7 @@ Partial Public Class Form1
         last_row = ws.Cells.Find("" & Chr(26) & "").Row
         ws.Range("A" & 3, "G" & last_row).ClearContents()
 
-        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year & "'"
+        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year
 
         Do While sdr.Read
 
@@ -132,7 +132,7 @@ Partial Public Class Form1
         last_row = ws.Cells.Find("" & Chr(26) & "").Row
         ws.Range("A" & 3, "G" & last_row).ClearContents()
 
-        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year & "'"
+        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year
 
         Do While sdr.Read
 
@@ -163,7 +163,7 @@ Partial Public Class Form1
         last_row = ws.Cells.Find("" & Chr(26) & "").Row
         ws.Range("A" & 3, "G" & last_row).ClearContents()
 
-        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year & "'"
+        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year
 
         Do While sdr.Read
 
@@ -194,7 +194,7 @@ Partial Public Class Form1
         last_row = ws.Cells.Find("" & Chr(26) & "").Row
         ws.Range("A" & 3, "G" & last_row).ClearContents()
 
-        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year & "'"
+        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year
 
         Do While sdr.Read
 
@@ -224,7 +224,7 @@ Partial Public Class Form1
         last_row = ws.Cells.Find("" & Chr(26) & "").Row
         ws.Range("A" & 3, "G" & last_row).ClearContents()
 
-        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year & "'"
+        ws.Range("D1").Value = "'                   AS ENDING OF " & arr_group(Val(Month) - 1) & ", " & Year
 
         Do While sdr.Read
 

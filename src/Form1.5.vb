@@ -68,7 +68,7 @@ Partial Public Class Form1
 
         ' Val(MOUNTH) - 1 picks from the zero-based array, so month 1 gives "JANUARY". The month
         ' must be 1 to 12. The leading apostrophe makes Excel store the heading as text.
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR & "'"
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
 
         ' Clear empties the rows but keeps the columns. Without it, Fill would add this group's
         ' rows to the previous group's rows.
@@ -104,7 +104,7 @@ Partial Public Class Form1
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR & "'"
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -132,7 +132,7 @@ Partial Public Class Form1
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR & "'"
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -160,7 +160,7 @@ Partial Public Class Form1
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR & "'"
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -188,7 +188,7 @@ Partial Public Class Form1
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR & "'"
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -216,7 +216,7 @@ Partial Public Class Form1
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR & "'"
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)

@@ -20,7 +20,7 @@ Public Class ProcessTests
     <Fact>
     Public Sub ProcessIsFillsSheets1To6AndClearsDownToTheOldMarker()
         Dim book = Process(2034, Function(main) main.BtnProcessGPL)
-        Assert.Equal("                   AS ENDING OF FEBRUARY, 2034'", Session.Cell(book, 1, "D1"))
+        Assert.Equal("                   AS ENDING OF FEBRUARY, 2034", Session.Cell(book, 1, "D1"))
         Assert.Equal({CObj(41.0), "SALES", Nothing, Nothing, -150.0}, {"A3", "B3", "E3", "F3", "G3"}.Select(Function(c) Session.Cell(book, 1, c)))
         Assert.Equal({CObj(4111.0), -150.0, Nothing}, {"A4", "E4", "G4"}.Select(Function(c) Session.Cell(book, 1, c)))
         Assert.Equal(CObj(Chr(26).ToString), Session.Cell(book, 1, "A5"))
