@@ -400,7 +400,7 @@ Partial Public Class Form1
         '
         'SqlConnection1
         '
-        Me.SqlConnection1.ConnectionString = "Data Source=dbhost.example;Initial Catalog=CS_GL_CODEMAKER3;User ID=sa;password=<PASSWORD>"
+        Me.SqlConnection1.ConnectionString = "Data Source=dbhost.example;Initial Catalog=CS_GL_CODEMAKER3"
         Me.SqlConnection1.FireInfoMessageEventOnUserErrors = False
         '
         'DataSet1
