@@ -69,7 +69,7 @@ Partial Public Class Form1
             ' Minutes, Seconds and Milliseconds are components, not totals, and each part reads
             ' the clock again. Hours are dropped and parts are not zero-padded. For example,
             ' 62.345 s shows as "1m:2s:345ms", and 1 h 0 m 5 s shows as "0m:5s:...".
-            Me.LblTime.Text = CStr(DateTime.Now.Subtract(start).Minutes.ToString("0")) + "m:" + CStr(DateTime.Now.Subtract(start).Seconds.ToString("0")) + "s:" + CStr(DateTime.Now.Subtract(start).Milliseconds.ToString("0")) + "ms"
+            Me.LblTime.Text = DateTime.Now.Subtract(start).Minutes.ToString("0") + "m:" + DateTime.Now.Subtract(start).Seconds.ToString("0") + "s:" + DateTime.Now.Subtract(start).Milliseconds.ToString("0") + "ms"
 
             Me.Cursor = Cursors.Default
             exl.Cursor = Microsoft.Office.Interop.Excel.XlMousePointer.xlDefault
@@ -98,7 +98,7 @@ Partial Public Class Form1
             Dim start As DateTime = DateTime.Now
 
             ProcessGroupBS()
-            Me.LblTime.Text = CStr(DateTime.Now.Subtract(start).Minutes.ToString("0")) + "m:" + CStr(DateTime.Now.Subtract(start).Seconds.ToString("0")) + "s:" + CStr(DateTime.Now.Subtract(start).Milliseconds.ToString("0")) + "ms"
+            Me.LblTime.Text = DateTime.Now.Subtract(start).Minutes.ToString("0") + "m:" + DateTime.Now.Subtract(start).Seconds.ToString("0") + "s:" + DateTime.Now.Subtract(start).Milliseconds.ToString("0") + "ms"
 
             Me.Cursor = Cursors.Default
             exl.Cursor = Microsoft.Office.Interop.Excel.XlMousePointer.xlDefault
@@ -122,7 +122,7 @@ Partial Public Class Form1
             Dim start As DateTime = DateTime.Now
 
             ProcessGroupTB()
-            Me.LblTime.Text = CStr(DateTime.Now.Subtract(start).Minutes.ToString("0")) + "m:" + CStr(DateTime.Now.Subtract(start).Seconds.ToString("0")) + "s:" + CStr(DateTime.Now.Subtract(start).Milliseconds.ToString("0")) + "ms"
+            Me.LblTime.Text = DateTime.Now.Subtract(start).Minutes.ToString("0") + "m:" + DateTime.Now.Subtract(start).Seconds.ToString("0") + "s:" + DateTime.Now.Subtract(start).Milliseconds.ToString("0") + "ms"
 
             Me.Cursor = Cursors.Default
             exl.Cursor = Microsoft.Office.Interop.Excel.XlMousePointer.xlDefault
@@ -146,7 +146,7 @@ Partial Public Class Form1
             Dim start As DateTime = DateTime.Now
 
             ProcessPL2()
-            Me.LblTime.Text = CStr(DateTime.Now.Subtract(start).Minutes.ToString("0")) + "m:" + CStr(DateTime.Now.Subtract(start).Seconds.ToString("0")) + "s:" + CStr(DateTime.Now.Subtract(start).Milliseconds.ToString("0")) + "ms"
+            Me.LblTime.Text = DateTime.Now.Subtract(start).Minutes.ToString("0") + "m:" + DateTime.Now.Subtract(start).Seconds.ToString("0") + "s:" + DateTime.Now.Subtract(start).Milliseconds.ToString("0") + "ms"
 
             Me.Cursor = Cursors.Default
             exl.Cursor = Microsoft.Office.Interop.Excel.XlMousePointer.xlDefault
@@ -170,7 +170,7 @@ Partial Public Class Form1
             Dim start As DateTime = DateTime.Now
 
             ProcessCGS2()
-            Me.LblTime.Text = CStr(DateTime.Now.Subtract(start).Minutes.ToString("0")) + "m:" + CStr(DateTime.Now.Subtract(start).Seconds.ToString("0")) + "s:" + CStr(DateTime.Now.Subtract(start).Milliseconds.ToString("0")) + "ms"
+            Me.LblTime.Text = DateTime.Now.Subtract(start).Minutes.ToString("0") + "m:" + DateTime.Now.Subtract(start).Seconds.ToString("0") + "s:" + DateTime.Now.Subtract(start).Milliseconds.ToString("0") + "ms"
 
             Me.Cursor = Cursors.Default
             exl.Cursor = Microsoft.Office.Interop.Excel.XlMousePointer.xlDefault
@@ -197,7 +197,7 @@ Partial Public Class Form1
 
             ProcessInventory()
 
-            Me.LblTime.Text = CStr(DateTime.Now.Subtract(start).Minutes.ToString("0")) + "m:" + CStr(DateTime.Now.Subtract(start).Seconds.ToString("0")) + "s:" + CStr(DateTime.Now.Subtract(start).Milliseconds.ToString("0")) + "ms"
+            Me.LblTime.Text = DateTime.Now.Subtract(start).Minutes.ToString("0") + "m:" + DateTime.Now.Subtract(start).Seconds.ToString("0") + "s:" + DateTime.Now.Subtract(start).Milliseconds.ToString("0") + "ms"
 
             Me.Cursor = Cursors.Default
             exl.Cursor = Microsoft.Office.Interop.Excel.XlMousePointer.xlDefault
@@ -221,7 +221,7 @@ Partial Public Class Form1
 
             ProcessScrap()
 
-            Me.LblTime.Text = CStr(DateTime.Now.Subtract(start).Minutes.ToString("0")) + "m:" + CStr(DateTime.Now.Subtract(start).Seconds.ToString("0")) + "s:" + CStr(DateTime.Now.Subtract(start).Milliseconds.ToString("0")) + "ms"
+            Me.LblTime.Text = DateTime.Now.Subtract(start).Minutes.ToString("0") + "m:" + DateTime.Now.Subtract(start).Seconds.ToString("0") + "s:" + DateTime.Now.Subtract(start).Milliseconds.ToString("0") + "ms"
 
             Me.Cursor = Cursors.Default
             exl.Cursor = Microsoft.Office.Interop.Excel.XlMousePointer.xlDefault

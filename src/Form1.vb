@@ -49,9 +49,9 @@ Partial Public Class Form1
         NudMonth.Value = Date.Now.Month
         NudYear.Value = Date.Now.Year
 
-        SqlConnection1.ConnectionString = CStr(GetSqlConnString())
+        SqlConnection1.ConnectionString = GetSqlConnString()
 
-        LblServer.Text = CFDescription.ToString
+        LblServer.Text = CFDescription
 
     End Sub
 

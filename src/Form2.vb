@@ -123,7 +123,7 @@ Public Class Form2
         ' outside that range would throw.
         NudMonth.Value = Date.Now.Month
         NudYear.Value = Date.Now.Year
-        sqlconn.ConnectionString = CStr(Configuration.GetSqlConnString())
+        sqlconn.ConnectionString = Configuration.GetSqlConnString()
     End Sub
 
     Private Sub BtnLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnLoad.Click
@@ -218,7 +218,7 @@ Public Class Form2
         da.SelectCommand.Parameters.AddWithValue("@CSM_TYPE", IIf(RdoTypeA.Checked, "A", "B"))
         Dim rsm As New ADODB.Recordset
         Dim dt As New DataTable
-        Dim ws1 As Excel.Worksheet = CType(exl.Worksheets(1), Excel.Worksheet)
+        Dim ws1 As Excel.Worksheet = exl.Worksheets(1)
         ws1.Select()
         ' Clears the two output columns for rows 11-152 (142 rows) before writing.
         ws1.Range("F11", "G152").ClearContents()
