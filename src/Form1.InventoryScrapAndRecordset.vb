@@ -134,8 +134,6 @@ Partial Public Class Form1
         Dim sBranch As String = ""
         Dim sMonth As String = NudMonth.Value.ToString
         Dim sYear As String = NudYear.Value.ToString
-        Dim Months As String() = New String(11) {"JANUARY", "FEBRUARY", "MARCH", "APRIL", "MAY", "JUNE", _
-                                                 "JULY", "AUGUST", "SEPTEMBER", "OCTOBER", "NOVEMBER", "DECEMBER"}
         Dim ws As Excel.Worksheet
 
         ws = exl.Worksheets("INVENTORY")
@@ -199,8 +197,6 @@ Partial Public Class Form1
         Dim sBranch As String = ""
         Dim sMonth As String = NudMonth.Value.ToString
         Dim sYear As String = NudYear.Value.ToString
-        Dim Months As String() = New String(11) {"JANUARY", "FEBRUARY", "MARCH", "APRIL", "MAY", "JUNE", _
-                                                 "JULY", "AUGUST", "SEPTEMBER", "OCTOBER", "NOVEMBER", "DECEMBER"}
         Dim ws As Excel.Worksheet
 
         ws = exl.Worksheets("SCRAP")

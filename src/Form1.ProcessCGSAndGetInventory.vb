@@ -77,7 +77,6 @@ Partial Public Class Form1
 
     Private Sub ProcessCGS2()
         Dim exsheet As Excel.Worksheet
-        Dim STR As String = ""
         Dim MONTH1 As String = NudMonth.Value.ToString
         Dim YEAR1 As String = NudYear.Value.ToString
 
@@ -89,7 +88,7 @@ Partial Public Class Form1
         SqlDataAdapter1.SelectCommand.Parameters.AddWithValue("@YEAR", YEAR1)
         ' @BRANCH is added without a value and is set before each Fill.
         SqlDataAdapter1.SelectCommand.Parameters.Add("@BRANCH", SqlDbType.VarChar)
-        Dim RST As New ADODB.Recordset
+        Dim RST As ADODB.Recordset
 
         Dim dt1 As New DataTable
 
@@ -105,7 +104,6 @@ Partial Public Class Form1
         dt1.Columns.Remove("SGR")
         dt1.Columns.Remove("ACC_WT")
         dt1.Columns.Remove("ACC_AMT")
-        RST = New ADODB.Recordset
         RST = ConvertToRecordset(dt1)
         ' CopyFromRecordset writes no header, so data starts at A3 below the existing rows 1-2.
         exsheet.Range("A3").CopyFromRecordset(RST)
@@ -124,7 +122,6 @@ Partial Public Class Form1
         dt1.Columns.Remove("SGR")
         dt1.Columns.Remove("ACC_WT")
         dt1.Columns.Remove("ACC_AMT")
-        RST = New ADODB.Recordset
         RST = ConvertToRecordset(dt1)
         exsheet.Range("A3").CopyFromRecordset(RST)
 
@@ -140,7 +137,6 @@ Partial Public Class Form1
         dt1.Columns.Remove("SGR")
         dt1.Columns.Remove("ACC_WT")
         dt1.Columns.Remove("ACC_AMT")
-        RST = New ADODB.Recordset
         RST = ConvertToRecordset(dt1)
         exsheet.Range("A3").CopyFromRecordset(RST)
 
@@ -156,7 +152,6 @@ Partial Public Class Form1
         dt1.Columns.Remove("SGR")
         dt1.Columns.Remove("ACC_WT")
         dt1.Columns.Remove("ACC_AMT")
-        RST = New ADODB.Recordset
         RST = ConvertToRecordset(dt1)
         exsheet.Range("A3").CopyFromRecordset(RST)
 
@@ -172,7 +167,6 @@ Partial Public Class Form1
         dt1.Columns.Remove("SGR")
         dt1.Columns.Remove("ACC_WT")
         dt1.Columns.Remove("ACC_AMT")
-        RST = New ADODB.Recordset
         RST = ConvertToRecordset(dt1)
         exsheet.Range("A3").CopyFromRecordset(RST)
 

@@ -20,7 +20,6 @@ Partial Public Class Form1
         Dim MOUNTH, YEAR As String
         Dim DA As SqlClient.SqlDataAdapter
         Dim RC As Integer
-        Dim SHEET As Integer
         Dim MTH As String = ""
         Dim ADOR As ADODB.Recordset
         Dim WS As Excel.Worksheet
@@ -46,7 +45,6 @@ Partial Public Class Form1
         ' The parameters are added once. Each region sets their values again before it fills the
         ' table.
         DA.SelectCommand.Parameters.AddWithValue("@TYPE", "FS")
-        ADOR = New ADODB.Recordset
 
 #Region "ALL BRANCHES"
         ' The sheets are picked by position, 13 to 18, one per branch group. The workbook's sheet
@@ -60,7 +58,6 @@ Partial Public Class Form1
         DA.SelectCommand.Parameters.Item("@EMONTH").Value = MOUNTH
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "A"
-        SHEET = 3
         ' The sheet must already hold the Chr(26) marker left by an earlier run. Its row is where
         ' the old data ends, and the clear below runs down to it.
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
@@ -80,7 +77,6 @@ Partial Public Class Form1
         ' sheet.
         DataTable1.Columns.Remove(DataTable1.Columns("ACC_NAME_THA"))
 
-        ADOR = New ADODB.Recordset
 
         ADOR = ConvertToRecordset(DataTable1)
         WS.Range("A3").CopyFromRecordset(ADOR)
@@ -100,7 +96,6 @@ Partial Public Class Form1
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "0"
 
-        SHEET = 3
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
@@ -111,7 +106,6 @@ Partial Public Class Form1
 
         DataTable1.Columns.Remove(DataTable1.Columns("ACC_NAME_THA"))
 
-        ADOR = New ADODB.Recordset
 
         ADOR = ConvertToRecordset(DataTable1)
         WS.Range("A3").CopyFromRecordset(ADOR)
@@ -128,7 +122,6 @@ Partial Public Class Form1
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "1"
 
-        SHEET = 3
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
@@ -139,7 +132,6 @@ Partial Public Class Form1
 
         DataTable1.Columns.Remove(DataTable1.Columns("ACC_NAME_THA"))
 
-        ADOR = New ADODB.Recordset
 
         ADOR = ConvertToRecordset(DataTable1)
         WS.Range("A3").CopyFromRecordset(ADOR)
@@ -156,7 +148,6 @@ Partial Public Class Form1
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "4"
 
-        SHEET = 3
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
@@ -167,7 +158,6 @@ Partial Public Class Form1
 
         DataTable1.Columns.Remove(DataTable1.Columns("ACC_NAME_THA"))
 
-        ADOR = New ADODB.Recordset
 
         ADOR = ConvertToRecordset(DataTable1)
         WS.Range("A3").CopyFromRecordset(ADOR)
@@ -184,7 +174,6 @@ Partial Public Class Form1
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "2"
 
-        SHEET = 3
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
@@ -195,7 +184,6 @@ Partial Public Class Form1
 
         DataTable1.Columns.Remove(DataTable1.Columns("ACC_NAME_THA"))
 
-        ADOR = New ADODB.Recordset
 
         ADOR = ConvertToRecordset(DataTable1)
         WS.Range("A3").CopyFromRecordset(ADOR)
@@ -212,7 +200,6 @@ Partial Public Class Form1
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "5"
 
-        SHEET = 3
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
@@ -223,7 +210,6 @@ Partial Public Class Form1
 
         DataTable1.Columns.Remove(DataTable1.Columns("ACC_NAME_THA"))
 
-        ADOR = New ADODB.Recordset
 
         ADOR = ConvertToRecordset(DataTable1)
         WS.Range("A3").CopyFromRecordset(ADOR)

@@ -14,7 +14,6 @@ Partial Public Class Form1
     Private Sub ProcessPL2()
 
         Dim Month, Year As String
-        Dim branch As String = ""
 
         Month = NudMonth.Value.ToString
 
@@ -46,7 +45,7 @@ Partial Public Class Form1
         ' worksheets.
         adp.SelectCommand.Parameters.Add("@BRANCH", SqlDbType.VarChar)
 
-        Dim rs As New ADODB.Recordset
+        Dim rs As ADODB.Recordset
         Dim TU As New DataTable
 
         Dim WS As Microsoft.Office.Interop.Excel.Worksheet
@@ -66,7 +65,6 @@ Partial Public Class Form1
         TU.Columns.Remove("GR")
         TU.Columns.Remove("ACC_WT")
         TU.Columns.Remove("ACC_AMT")
-        rs = New ADODB.Recordset
         rs = ConvertToRecordset(TU)
 
         ' CopyFromRecordset writes the remaining columns in table order, starting at A3.
@@ -85,7 +83,6 @@ Partial Public Class Form1
         TU.Columns.Remove("GR")
         TU.Columns.Remove("ACC_WT")
         TU.Columns.Remove("ACC_AMT")
-        rs = New ADODB.Recordset
         rs = ConvertToRecordset(TU)
 
         WS.Range("A3").CopyFromRecordset(rs)
@@ -102,7 +99,6 @@ Partial Public Class Form1
         TU.Columns.Remove("GR")
         TU.Columns.Remove("ACC_WT")
         TU.Columns.Remove("ACC_AMT")
-        rs = New ADODB.Recordset
         rs = ConvertToRecordset(TU)
 
         WS.Range("A3").CopyFromRecordset(rs)
@@ -120,7 +116,6 @@ Partial Public Class Form1
         TU.Columns.Remove("GR")
         TU.Columns.Remove("ACC_WT")
         TU.Columns.Remove("ACC_AMT")
-        rs = New ADODB.Recordset
         rs = ConvertToRecordset(TU)
 
         WS.Range("A3").CopyFromRecordset(rs)
@@ -136,7 +131,6 @@ Partial Public Class Form1
         TU.Columns.Remove("GR")
         TU.Columns.Remove("ACC_WT")
         TU.Columns.Remove("ACC_AMT")
-        rs = New ADODB.Recordset
         rs = ConvertToRecordset(TU)
 
         WS.Range("A3").CopyFromRecordset(rs)

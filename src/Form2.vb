@@ -158,7 +158,6 @@ Public Class Form2
             sqlconn.Open()
             Me.Cursor = Cursors.WaitCursor
             exl.Cursor = Excel.XlMousePointer.xlWait
-            Dim start As DateTime = DateTime.Now
 
             'Call Main Process Function
             ProcessASC()
@@ -216,7 +215,7 @@ Public Class Form2
         da.SelectCommand.Parameters.AddWithValue("@BMONTH", CurrentMonth)
         da.SelectCommand.Parameters.AddWithValue("@YEAR", CurrentYear)
         da.SelectCommand.Parameters.AddWithValue("@CSM_TYPE", IIf(RdoTypeA.Checked, "A", "B"))
-        Dim rsm As New ADODB.Recordset
+        Dim rsm As ADODB.Recordset
         Dim dt As New DataTable
         Dim ws1 As Excel.Worksheet = exl.Worksheets(1)
         ws1.Select()
@@ -232,7 +231,6 @@ Public Class Form2
         dt.Columns.Remove("TR_DEBIT")
         dt.Columns.Remove("T9")
         dt.Columns.Remove("CONVERS")
-        rsm = New ADODB.Recordset
         rsm = ConvertToRecordset(dt)
         ' CopyFromRecordset writes values only, with no header row.
         ws1.Range("F11").CopyFromRecordset(rsm)
