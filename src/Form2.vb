@@ -7,9 +7,9 @@ Public Class Form2
 
     Private Function ConvertToRecordset(ByVal inTable As DataTable) As ADODB.Recordset
         Dim result As New ADODB.Recordset()
-        ' Client-side cursor (adUseClient). A recordset with no connection and no source needs it
-        ' to hold rows in memory.
-        result.CursorLocation = 3
+        ' A recordset with no connection and no source needs a client-side cursor to hold rows in
+        ' memory.
+        result.CursorLocation = ADODB.CursorLocationEnum.adUseClient
 
         Dim result_Fields As ADODB.Fields = result.Fields
         Dim inColumns As System.Data.DataColumnCollection = inTable.Columns
