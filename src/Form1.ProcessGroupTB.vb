@@ -17,15 +17,15 @@ Partial Public Class Form1
     ''' chosen month and year.
     ''' </summary>
     Private Function ProcessGroupTB() As String
-        Dim MOUNTH, YEAR As String
+        Dim MONTH, YEAR As String
         Dim DA As SqlClient.SqlDataAdapter
         Dim RC As Integer
-        Dim MTH As String = ""
+        Dim RES As String = ""
         Dim ADOR As ADODB.Recordset
         Dim WS As Excel.Worksheet
 
 
-        MOUNTH = NudMonth.Value.ToString
+        MONTH = NudMonth.Value.ToString
         YEAR = NudYear.Value.ToString
 
 
@@ -54,8 +54,8 @@ Partial Public Class Form1
         WS.DisplayPageBreaks = False
 
         ' The begin and end months are the same, so each run covers one month only.
-        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MOUNTH
-        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MOUNTH
+        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MONTH
+        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MONTH
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "A"
         ' The sheet must already hold the Chr(26) marker left by an earlier run. Its row is where
@@ -63,9 +63,9 @@ Partial Public Class Form1
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        ' Val(MOUNTH) - 1 picks from the zero-based array, so month 1 gives "JANUARY". The month
+        ' Val(MONTH) - 1 picks from the zero-based array, so month 1 gives "JANUARY". The month
         ' must be 1 to 12. The leading apostrophe makes Excel store the heading as text.
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MONTH) - 1) & ", " & YEAR
 
         ' Clear empties the rows but keeps the columns. Without it, Fill would add this group's
         ' rows to the previous group's rows.
@@ -91,15 +91,15 @@ Partial Public Class Form1
         WS.Select()
         WS.DisplayPageBreaks = False
 
-        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MOUNTH
-        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MOUNTH
+        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MONTH
+        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MONTH
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "0"
 
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MONTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -117,15 +117,15 @@ Partial Public Class Form1
         WS.Select()
         WS.DisplayPageBreaks = False
 
-        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MOUNTH
-        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MOUNTH
+        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MONTH
+        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MONTH
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "1"
 
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MONTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -143,15 +143,15 @@ Partial Public Class Form1
         WS.Select()
         WS.DisplayPageBreaks = False
 
-        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MOUNTH
-        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MOUNTH
+        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MONTH
+        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MONTH
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "4"
 
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MONTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -169,15 +169,15 @@ Partial Public Class Form1
         WS.Select()
         WS.DisplayPageBreaks = False
 
-        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MOUNTH
-        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MOUNTH
+        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MONTH
+        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MONTH
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "2"
 
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MONTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -195,15 +195,15 @@ Partial Public Class Form1
         WS.Select()
         WS.DisplayPageBreaks = False
 
-        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MOUNTH
-        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MOUNTH
+        DA.SelectCommand.Parameters.Item("@BMONTH").Value = MONTH
+        DA.SelectCommand.Parameters.Item("@EMONTH").Value = MONTH
         DA.SelectCommand.Parameters.Item("@YEAR").Value = YEAR
         DA.SelectCommand.Parameters.Item("@BRANCH_CODE").Value = "5"
 
         RC = WS.Cells.Find(CStr(Chr(26)), , , , , XlSearchDirection.xlNext).Row
         WS.Range("A" & 3, "I" & RC).ClearContents()
 
-        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MOUNTH) - 1) & ", " & YEAR
+        WS.Range("D1").Value = "'                   AS ENDING OF " & MTHARR(Val(MONTH) - 1) & ", " & YEAR
 
         DataTable1.Clear()
         DA.Fill(DataTable1)
@@ -216,6 +216,6 @@ Partial Public Class Form1
 
         WS.Range("A" & DataTable1.Rows.Count + 3).Value = CStr(Chr(26))
 #End Region
-        Return (MTH)
+        Return RES
     End Function
 End Class
