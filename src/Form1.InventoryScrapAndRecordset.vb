@@ -1,7 +1,5 @@
 Imports System.Data
 Imports System.Data.SqlClient
-Imports System.IO.File
-Imports ADODB
 Imports Microsoft.Office.Interop
 
 Partial Public Class Form1

@@ -1,14 +1,10 @@
 Imports System.Data.SqlClient
-Imports System.Drawing.Printing
 Imports Excel = Microsoft.Office.Interop.Excel
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
 
-#Region "Private members"
-
-#End Region
 #Region "PROCESS"
 
     ''' <summary>

@@ -1,16 +1,9 @@
 Imports System.Data.SqlClient
-Imports System.Math
 Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
-Imports System.DBNull
-Imports System.Data.OleDb
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
-
-#Region " Windows Form Designer generated code "
-
-#End Region
 
     ''' <summary>
     ''' Fills six sheets in turn, using the ledger procedure's results for each branch group and the

@@ -1,4 +1,3 @@
-Imports ADODB
 Imports xls = Microsoft.Office.Interop.Excel
 
 Partial Public Class Form1

@@ -1,7 +1,4 @@
 Imports Microsoft.Office.Interop
-Imports System.Security.Cryptography
-
-Imports Microsoft.Win32.Registry
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form

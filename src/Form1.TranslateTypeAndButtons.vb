@@ -1,7 +1,4 @@
-Imports System.IO.Path
-Imports System.Security.Permissions
 Imports System.Data.SqlClient
-Imports System.Data.OleDb
 Imports Microsoft.Office.Interop
 
 
