@@ -3,8 +3,6 @@ Imports System.Data.SqlClient
 Imports Microsoft.Office.Interop
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
-
     Private Sub FillInventory(ByVal sheet As Excel.Worksheet, ByVal Year As String, ByVal Month As String)
         Dim sCRCell As String = ""
         Dim sEGCell As String = ""

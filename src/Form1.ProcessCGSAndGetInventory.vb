@@ -2,8 +2,6 @@ Imports System.Data.SqlClient
 Imports Microsoft.Office.Interop
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
-
     Private Function ProcessCGS() As String
         Dim str As String = ""
         Dim MONTH1 As String = NudMonth.Value.ToString

@@ -1,6 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
-
     Private Function ProcessGroupBS() As String
         Dim res As String
         Dim Month, Year As String

@@ -2,8 +2,6 @@ Imports System.Data.SqlClient
 Imports Excel = Microsoft.Office.Interop.Excel
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
-
 
 #Region "PROCESS"
 

@@ -3,8 +3,6 @@ Imports Microsoft.Office.Interop
 Imports Microsoft.Office.Interop.Excel
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
-
     ''' <summary>
     ''' Fills six sheets in turn, using the ledger procedure's results for each branch group and the
     ''' chosen month and year.

@@ -1,8 +1,6 @@
 Imports xls = Microsoft.Office.Interop.Excel
 
 Partial Public Class Form1
-    Inherits Form
-
     ''' <summary>
     ''' Fills the PL sheet for the month and year chosen in NudMonth and NudYear, reading from
     ''' GL_REVENUE and GL_COM over SqlConnection1, which must already be open. The return value is

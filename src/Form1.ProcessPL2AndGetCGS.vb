@@ -1,8 +1,6 @@
 Imports Microsoft.Office.Interop
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
-
 #Region "Forced Liquadation"
 
 #Region "PROFIT / LOSSFROM INVESTMENT AGAINST FORCED LIQUIDATION"

@@ -3,8 +3,6 @@ Imports Microsoft.Office.Interop
 
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
-
 #Region "method"
     ''' <summary>
     ''' Maps a CLR column type to an ADODB field type by matching its full type name exactly, for

@@ -1,7 +1,5 @@
 Imports Microsoft.Office.Interop.Excel
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
-
     ''' <summary>
     ''' Releases the RCW until its reference count reaches zero so Excel can exit. Errors are
     ''' ignored, and ByRef lets the Finally block clear the caller's variable too.
